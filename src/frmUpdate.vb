@@ -80,6 +80,7 @@ Public Class frmUpdate
             ' later.
             ppApp.ActiveWindow.Selection.ShapeRange.Item(1).Name = shpName
             cUpdate.DiagrammSchreiben(shpName, txtDatei.Text & " | " & txtTabelle.Text & " | " & UCase(txtBereich.Text), True)
+            DiagrammNeu = False
         Else
             cUpdate.DiagrammSchreiben(shpName, txtDatei.Text & " | " & txtTabelle.Text & " | " & UCase(txtBereich.Text), False)
         End If
