@@ -9,15 +9,32 @@ Namespace Microsoft.Office.Interop.Excel
     Public Class Application
         Public ReadOnly Property Workbooks As New Workbooks With {.Application = Me}
         Public ReadOnly Property ActiveWindow As New Window
-        Public Property ActiveWorkbook As Workbook
-        Public Property Visible As Boolean
+        Public ReadOnly Property ActiveWorkbook As Workbook
+        Private window As ExcelWindow
 
         Public Sub New()
             Register("Excel.Application", Me)
         End Sub
 
+        ''' <summary>True shows the window of the active workbook.</summary>
+        Public Property Visible As Boolean
+            Get
+                Return window IsNot Nothing AndAlso window.Visible
+            End Get
+            Set(value As Boolean)
+                If window Is Nothing Then window = New ExcelWindow(Me)
+                window.Visible = value
+            End Set
+        End Property
+
+        Friend Sub Activate(book As Workbook)
+            _ActiveWorkbook = book
+            If window IsNot Nothing Then window.ShowWorkbook()
+        End Sub
+
         Public Sub Quit()
             Revoke("Excel.Application", Me)
+            If window IsNot Nothing Then window.Close()
         End Sub
     End Class
 
@@ -64,7 +81,7 @@ Namespace Microsoft.Office.Interop.Excel
         End Function
 
         Public Sub Activate()
-            Application.ActiveWorkbook = Me
+            Application.Activate(Me)
         End Sub
     End Class
 
@@ -129,13 +146,16 @@ Namespace Microsoft.Office.Interop.Excel
         End Sub
 
         Private Shared Function CellAddress(cell As Drawing.Point) As String
+            Return "$" & ColumnName(cell.X) & "$" & cell.Y
+        End Function
+
+        Friend Shared Function ColumnName(column As Integer) As String
             Dim letters = ""
-            Dim column = cell.X
             Do While column > 0
                 letters = ChrW(AscW("A"c) + (column - 1) Mod 26) & letters
                 column = (column - 1) \ 26
             Loop
-            Return "$" & letters & "$" & cell.Y
+            Return letters
         End Function
     End Class
 End Namespace
