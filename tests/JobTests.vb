@@ -17,6 +17,7 @@ Public Class JobTests
     <Fact> Sub Load()
         InAddInDomain(Sub()
             Open("en-US")
+            addIn = CreateObject("SelneVel.Connect")
             addIn.OnConnection(app, ext_ConnectMode.ext_cm_Startup, Nothing, Nothing)
             Assert.Empty(app.CommandBars)
             addIn.OnStartupComplete(Nothing)
@@ -26,6 +27,7 @@ Public Class JobTests
             Assert.Equal({"Definition|CallatorUpd1", "Chart data refresh|CallatorUpd2"}, bar.Controls.Select(Function(b) b.Caption & "|" & b.Tag))
             addIn.OnBeginShutdown(Nothing)
             Open("de-DE")
+            addIn = CreateObject("SelneVel.Connect")
             addIn.OnConnection(app, ext_ConnectMode.ext_cm_Startup, Nothing, Nothing)
             addIn.OnStartupComplete(Nothing)
             Assert.Equal("Daten aktualisieren", app.CommandBars("SelneVel").Controls(1).Caption)
@@ -183,6 +185,19 @@ Public Class JobTests
         End Sub)
     End Sub
 
+    <Fact> Sub StartFromHost()
+        InAddInDomain(Sub()
+            Start()
+            Dim window As New PowerPointWindow(app, addIn)
+            window.Show()
+            window.Controls.OfType(Of ListBox).Single().SelectedIndex = 0
+            window.Controls.OfType(Of FlowLayoutPanel).Single().Controls.OfType(Of Button).First(Function(b) b.Text = "Definition").PerformClick()
+            Assert.Equal("Object 2", Application.OpenForms.OfType(Of frmUpdate).Single().Label1.Text)
+            window.Close()
+            Assert.Empty(app.CommandBars)
+        End Sub)
+    End Sub
+
     ''' <summary>Runs the test in an AppDomain of its own; a failure comes back with its text.</summary>
     Private Shared Sub InAddInDomain(test As CrossAppDomainDelegate)
         Dim domain = AppDomain.CreateDomain("SelneVel", Nothing, AppDomain.CurrentDomain.SetupInformation)
@@ -215,13 +230,12 @@ Public Class JobTests
         presentation.Save(file)
         If app Is Nothing Then app = New PowerPoint.Application
         app.ActivePresentation = New PowerPoint.Presentation(file)
-        addIn = CreateObject("SelneVel.Connect")
     End Sub
 
+    ''' <summary>Opens the presentation and loads the add-in as the stand-in PowerPoint does.</summary>
     Private Shared Sub Start()
         Open("en-US")
-        addIn.OnConnection(app, ext_ConnectMode.ext_cm_Startup, Nothing, Nothing)
-        addIn.OnStartupComplete(Nothing)
+        addIn = PowerPointHost.LoadAddIn(app)
     End Sub
 
     Private Shared Sub Click(tag As String)
