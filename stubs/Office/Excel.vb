@@ -22,7 +22,7 @@ Namespace Microsoft.Office.Interop.Excel
                 Return window IsNot Nothing AndAlso window.Visible
             End Get
             Set(value As Boolean)
-                If window Is Nothing Then window = New ExcelWindow(Me)
+                If window Is Nothing OrElse window.IsDisposed Then window = New ExcelWindow(Me)
                 window.Visible = value
             End Set
         End Property
