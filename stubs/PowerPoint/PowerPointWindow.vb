@@ -46,7 +46,8 @@ Public Class PowerPointWindow
     ''' <summary>Keeps the list current when the add-in renames a shape.</summary>
     Private Sub refreshTimer_Tick(sender As Object, e As EventArgs) Handles refreshTimer.Tick
         For i = 0 To shapeList.Count - 1
-            If CStr(shapes.Items(i)) <> Describe(shapeList(i)) Then shapes.Items(i) = Describe(shapeList(i))
+            Dim label = Describe(shapeList(i))
+            If CStr(shapes.Items(i)) <> label Then shapes.Items(i) = label
         Next
     End Sub
 End Class
