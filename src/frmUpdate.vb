@@ -104,11 +104,13 @@ Public Class frmUpdate
             Me.Width = txtBereich.Width + 20 + cmdExcel.Width + 20
             Me.Height = cmdExcel.Height + 40
             ' Set before ExcelVerweis, which on a failed open clicks this button again to restore
-            ' the layout through the Else branch.
+            ' the layout through the Else branch; the form then stays as restored.
             Zustand = True
             Call ExcelVerweis()
-            Me.TopMost = True
-            Me.ControlBox = False
+            If Zustand = True Then
+                Me.TopMost = True
+                Me.ControlBox = False
+            End If
         Else
             txtBereich.Left = PosC(0, 1)
             txtBereich.Top = PosC(1, 1)
@@ -159,8 +161,8 @@ Public Class frmUpdate
                     Zustand = True
                     If neuinst = True Then
                         exApp.Quit()
-                        exApp = Nothing
                     End If
+                    exApp = Nothing
                     cmdExcel.PerformClick()
                 Else
                     MsgBox(Err.Number & " " & ex.Message)

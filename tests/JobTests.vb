@@ -102,9 +102,14 @@ Public Class JobTests
             Assert.Equal(2, excel.Workbooks.Count)
             Assert.Same(excel.Workbooks(0), excel.ActiveWorkbook)
             form.cmdExcel.PerformClick()
+            ' A file the running Excel can't open: the form comes back whole, its fields kept.
+            Dim kept = {form.txtTabelle.Text, form.txtBereich.Text, True, False}
+            excel.ActiveWorkbook.Worksheets("Kosten").Range("B2").Select()
+            form.txtDatei.Text = IO.Path.Combine(IO.Path.GetTempPath(), "fehlt.xls")
+            Answering(Sub() form.cmdExcel.PerformClick())
+            Assert.Equal(kept, {form.txtTabelle.Text, form.txtBereich.Text, form.ControlBox, form.TopMost})
             ' A file Excel can't open: the Excel started for it quits and the form comes back.
             excel.Quit()
-            form.txtDatei.Text = IO.Path.Combine(IO.Path.GetTempPath(), "fehlt.xls")
             Dim said = Answering(Sub() form.cmdExcel.PerformClick())
             Assert.StartsWith("1004 ", said.Single().Split({": "}, 2, StringSplitOptions.None)(1))
             Assert.Throws(Of Exception)(Function() GetObject(, "Excel.Application"))
