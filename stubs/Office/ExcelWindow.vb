@@ -26,6 +26,7 @@ Namespace Microsoft.Office.Interop.Excel
                     .ColumnCount = Math.Max(1, sheet.Rows.Select(Function(row) row.Length).DefaultIfEmpty().Max())}
                 For Each column As DataGridViewColumn In grid.Columns
                     column.HeaderText = Range.ColumnName(column.Index + 1)
+                    column.SortMode = DataGridViewColumnSortMode.NotSortable
                 Next
                 For Each row In sheet.Rows
                     grid.Rows(grid.Rows.Add(row)).HeaderCell.Value = CStr(grid.Rows.Count)
