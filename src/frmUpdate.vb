@@ -5,6 +5,7 @@ Public Class frmUpdate
     ''' </summary>
     Private ppApp As PowerPoint.Application = GetObject(, "powerpoint.application")
     Private cUpdate As New clsUpdate
+    Private shp As PowerPoint.Shape
     Private shpName As String
     Private DiagrammNr As Integer
     Private DiagrammNeu As Boolean
@@ -37,7 +38,8 @@ Public Class frmUpdate
         Try
             ' With no shape selected the error is swallowed and shpName stays Nothing, so Left
             ' yields an empty string and the form closes with the no-chart message.
-            shpName = ppApp.ActiveWindow.Selection.ShapeRange.Item(1).Name
+            shp = ppApp.ActiveWindow.Selection.ShapeRange.Item(1)
+            shpName = shp.Name
         Catch ex As Exception
         End Try
         Label1.Text = shpName
@@ -76,9 +78,9 @@ Public Class frmUpdate
             cUpdate.DiagrammNrSchreiben(cUpdate.DiagrammNrLesen() + 1)
             shpName = "Diagramm" & cUpdate.DiagrammNrLesen()
             Label1.Text = shpName
-            ' Renamed before writing so the stored link key matches the name NamePrüfen reads
-            ' later.
-            ppApp.ActiveWindow.Selection.ShapeRange.Item(1).Name = shpName
+            ' The form's own shape, even if the selection has changed since; renamed before
+            ' writing so the stored link key matches the name NamePrüfen reads later.
+            shp.Name = shpName
             cUpdate.DiagrammSchreiben(shpName, txtDatei.Text & " | " & txtTabelle.Text & " | " & UCase(txtBereich.Text), True)
             DiagrammNeu = False
         Else

@@ -121,6 +121,8 @@ Public Class JobTests
         InAddInDomain(Sub()
             Start()
             Dim form = Definition("Object 2")
+            ' Another shape selected while the form is open: Save still links the form's chart.
+            app.ActiveWindow.Selection.Shape = app.ActivePresentation.Slides(1).Shapes(1)
             form.txtDatei.Text = xls
             form.txtTabelle.Text = "Kosten"
             form.txtBereich.Text = "a2:b4"
