@@ -61,19 +61,19 @@ Sub OnStartupComplete(ByRef custom As Array) Implements _
     SetSpracheID(CShort(applicationObject.LanguageSettings.LanguageID(MsoAppLanguageID.msoLanguageIDUI)))
 
 
-    Dim woBars As Microsoft.Office.Core.CommandBars, ybBar As Microsoft.Office.Core.CommandBar
+    Dim oBars As Microsoft.Office.Core.CommandBars, oBar As Microsoft.Office.Core.CommandBar
 
     ' Neuen Commandbar hinzufügen
-    woBars = applicationObject.CommandBars
+    oBars = applicationObject.CommandBars
     ' This name is also used to delete the bar in OnBeginShutdown, so keep both equal.
-    ybBar = woBars.Add("SelneVel")
+    oBar = oBars.Add("SelneVel")
 
     ' Button erzeugen (falls der Button nach Löschung des Commandbars
     ' noch vorhanden ist, wird er nicht neu erzeugt
-    MyButton1 = ybBar.Controls("CallatorUpd1")
+    MyButton1 = oBar.Controls("CallatorUpd1")
     ' The lookup string and the Tag set below are the same literal, so change them together.
     If MyButton1 Is Nothing Then
-        MyButton1 = ybBar.Controls.Add(MsoControlType.msoControlButton)
+        MyButton1 = oBar.Controls.Add(MsoControlType.msoControlButton)
         With MyButton1
             .Caption = SprachText(0)
             .Style = MsoButtonStyle.msoButtonCaption
@@ -87,9 +87,9 @@ Sub OnStartupComplete(ByRef custom As Array) Implements _
 
     ' Button erzeugen (falls der Button nach Löschung des Commandbars
     ' noch vorhanden ist, wird er nicht neu erzeugt
-    MyButton2 = ybBar.Controls("CallatorUpd2")
+    MyButton2 = oBar.Controls("CallatorUpd2")
     If MyButton2 Is Nothing Then
-        MyButton2 = ybBar.Controls.Add(MsoControlType.msoControlButton)
+        MyButton2 = oBar.Controls.Add(MsoControlType.msoControlButton)
         With MyButton2
             .Caption = SprachText(1)
             .Style = MsoButtonStyle.msoButtonCaption
@@ -98,13 +98,13 @@ Sub OnStartupComplete(ByRef custom As Array) Implements _
             .Visible = True
         End With
     End If
-    ybBar.Visible = True
-    ybBar.Position = MsoBarPosition.msoBarTop
+    oBar.Visible = True
+    oBar.Position = MsoBarPosition.msoBarTop
 
-    ybBar = Nothing
+    oBar = Nothing
 
     ' Cleanup
-    woBars = Nothing
+    oBars = Nothing
 End Sub
 
 Sub OnDisconnection(ByVal RemoveMode As Extensibility.ext_DisconnectMode, ByRef custom As System.Array) Implements _
