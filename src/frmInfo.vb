@@ -25,7 +25,7 @@ Public NotInheritable Class frmInfo
         Me.LabelCompanyName.Text = My.Application.Info.CompanyName
         ' The text is the description, a CRLF line break, then SprachText(20) followed by Lizenz
         ' with no separator.
-        Me.TextBoxDescription.Text = My.Application.Info.Description & Chr(13) & Chr(10) & SprachText(20) & Lizenz
+        Me.TextBoxDescription.Text = My.Application.Info.Description & vbCrLf & SprachText(20) & Lizenz
     End Sub
 
     Private Sub OKButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OKButton.Click
